@@ -87,19 +87,23 @@ Public Class Form1Tests
         server.Start()
         Dim thread As New Thread(
             Sub()
-                Do While server.IsListening
-                    Dim context = server.GetContext()
-                    Dim path = context.Request.Url.AbsolutePath
-                    SyncLock requested
-                        requested.Add(path)
-                    End SyncLock
-                    If served.ContainsKey(path) Then
-                        context.Response.OutputStream.Write(served(path), 0, served(path).Length)
-                    Else
-                        context.Response.StatusCode = 404
-                    End If
-                    context.Response.Close()
-                Loop
+                Try
+                    Do While server.IsListening
+                        Dim context = server.GetContext()
+                        Dim path = context.Request.Url.AbsolutePath
+                        SyncLock requested
+                            requested.Add(path)
+                        End SyncLock
+                        If served.ContainsKey(path) Then
+                            context.Response.OutputStream.Write(served(path), 0, served(path).Length)
+                        Else
+                            context.Response.StatusCode = 404
+                        End If
+                        context.Response.Close()
+                    Loop
+                Catch ex As HttpListenerException
+                    ' Stop ends the wait for the next request.
+                End Try
             End Sub) With {.IsBackground = True}
         thread.Start()
         Return server
