@@ -16,6 +16,8 @@ Public Class Form1
         AddHandler webClient.DownloadProgressChanged, AddressOf Downloading
         AddHandler webClient.DownloadFileCompleted, AddressOf DownloadCompleted
         Me.html = GetHtmlDocument(e.Data.GetData(DataFormats.Html))
+        ' No other drop is taken until these links are all downloaded or one fails.
+        Me.AllowDrop = False
         count = 0
         ' TopMost is dropped so the folder dialog can show above the form.
         Me.TopMost = False
@@ -53,6 +55,7 @@ Public Class Form1
             Me.TopMost = False
             ' On error the partial file is deleted and no further links are downloaded.
             My.Computer.FileSystem.DeleteFile(FolderBrowserDialog1.SelectedPath + "\" + filename)
+            Me.AllowDrop = True
             MsgBox(filename + " 파일에서 오류가 발생하였습니다.")
             Me.TopMost = True
             Return
@@ -68,6 +71,7 @@ Public Class Form1
         Else
             Me.TopMost = False
             Label1.Text = "다운로드 대기 중"
+            Me.AllowDrop = True
             MsgBox("다운로드가 완료되었습니다.")
             Me.TopMost = True
         End If

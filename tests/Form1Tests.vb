@@ -12,6 +12,7 @@ Public Class Form1Tests
     Private ReadOnly requested As New List(Of String)
     Private ReadOnly messages As New List(Of String)
     Private folderDialogs As Integer
+    Private ReadOnly allowDropAtFolderDialog As New List(Of Boolean)
 
     <Fact>
     Public Sub StartMakesTheWindowWithItsPicture()
@@ -28,19 +29,24 @@ Public Class Form1Tests
         Assert.Equal(served("/files/b.bin"), File.ReadAllBytes(Path.Combine(folder, "b.bin")))
         Assert.Equal({"다운로드가 완료되었습니다."}, messages)
         Assert.Equal("다운로드 대기 중", form.Label1.Text)
+        ' A second drop is refused while the links download, and taken again once they are done.
+        Assert.Equal({False, False}, allowDropAtFolderDialog)
+        Assert.True(form.AllowDrop)
     End Sub
 
     <Fact>
     Public Sub AFailingLinkIsDeletedNamedAndEndsTheDownloads()
-        Drop("<a href=""{0}/files/a.txt"">a.txt</a> <a href=""{0}/files/missing.pdf"">missing.pdf</a> <a href=""{0}/files/b.bin"">b.bin</a>", "OK")
+        Dim form = Drop("<a href=""{0}/files/a.txt"">a.txt</a> <a href=""{0}/files/missing.pdf"">missing.pdf</a> <a href=""{0}/files/b.bin"">b.bin</a>", "OK")
         Assert.True(File.Exists(Path.Combine(folder, "a.txt")))
         Assert.False(File.Exists(Path.Combine(folder, "missing.pdf")))
         Assert.Equal({"/files/a.txt", "/files/missing.pdf"}, requested)
         Assert.Equal({"missing.pdf 파일에서 오류가 발생하였습니다."}, messages)
+        Assert.True(form.AllowDrop)
     End Sub
 
     ' Drops the HTML on a new Form1 as Windows Forms does, answers the folder dialog with the given
-    ' buttons (OK chooses the test's folder) and the message box with OK, and waits for the message.
+    ' buttons (OK chooses the test's folder) and the message box with OK, and waits until the form
+    ' takes drops again.
     Private Function Drop(ByVal html As String, ParamArray folderAnswers As String()) As Form1
         Directory.CreateDirectory(folder)
         Dim server = Serve()
@@ -53,7 +59,7 @@ Public Class Form1Tests
         Dim data As New DataObject(DataFormats.Html, String.Format(html, server.Prefixes.First().TrimEnd("/"c)))
         GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.All)})
         Dim deadline = Date.Now.AddSeconds(30)
-        Do While messages.Count = 0 AndAlso Date.Now < deadline
+        Do While Not form.AllowDrop AndAlso Date.Now < deadline
             Application.DoEvents()
             Thread.Sleep(10)
         Loop
@@ -71,6 +77,7 @@ Public Class Form1Tests
                 messages.Add(text)
             Else
                 folderDialogs += 1
+                allowDropAtFolderDialog.Add(form.AllowDrop)
                 button = answers.Dequeue()
                 If button = "OK" Then form.FolderBrowserDialog1.SelectedPath = folder
             End If
