@@ -12,10 +12,12 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
+        If Not e.Data.GetDataPresent(DataFormats.Html) Then Return
         Dim webClient As New WebClient()
         AddHandler webClient.DownloadProgressChanged, AddressOf Downloading
         AddHandler webClient.DownloadFileCompleted, AddressOf DownloadCompleted
         Me.html = GetHtmlDocument(e.Data.GetData(DataFormats.Html))
+        If Me.html.Links.Count = 0 Then Return
         ' No other drop is taken until these links are all downloaded or one fails.
         Me.AllowDrop = False
         count = 0

@@ -23,7 +23,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub DroppedLinksAreDownloadedInTurnAfterCancelReopensTheFolderDialog()
-        Dim form = Drop("<a href=""{0}/files/a.txt"">  docs/a.txt </a> <a href=""{0}/files/b.bin"">b.bin</a>", "Cancel", "OK")
+        Dim form = Drop(DataFormats.Html, "<a href=""{0}/files/a.txt"">  docs/a.txt </a> <a href=""{0}/files/b.bin"">b.bin</a>", "Cancel", "OK")
         Assert.Equal(2, folderDialogs)
         Assert.Equal(served("/files/a.txt"), File.ReadAllBytes(Path.Combine(folder, "a.txt")))
         Assert.Equal(served("/files/b.bin"), File.ReadAllBytes(Path.Combine(folder, "b.bin")))
@@ -35,8 +35,17 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub ADropWithNoHyperlinksAsksNothingAndDownloadsNothing()
+        Drop(DataFormats.Text, "<a href=""{0}/files/a.txt"">a.txt</a>")
+        Drop(DataFormats.Html, "<p>a.txt</p>")
+        Assert.Equal(0, folderDialogs)
+        Assert.Empty(requested)
+        Assert.Empty(messages)
+    End Sub
+
+    <Fact>
     Public Sub AFailingLinkIsDeletedNamedAndEndsTheDownloads()
-        Dim form = Drop("<a href=""{0}/files/a.txt"">a.txt</a> <a href=""{0}/files/missing.pdf"">missing.pdf</a> <a href=""{0}/files/b.bin"">b.bin</a>", "OK")
+        Dim form = Drop(DataFormats.Html, "<a href=""{0}/files/a.txt"">a.txt</a> <a href=""{0}/files/missing.pdf"">missing.pdf</a> <a href=""{0}/files/b.bin"">b.bin</a>", "OK")
         Assert.True(File.Exists(Path.Combine(folder, "a.txt")))
         Assert.False(File.Exists(Path.Combine(folder, "missing.pdf")))
         Assert.Equal({"/files/a.txt", "/files/missing.pdf"}, requested)
@@ -44,10 +53,10 @@ Public Class Form1Tests
         Assert.True(form.AllowDrop)
     End Sub
 
-    ' Drops the HTML on a new Form1 as Windows Forms does, answers the folder dialog with the given
-    ' buttons (OK chooses the test's folder) and the message box with OK, and waits until the form
-    ' takes drops again.
-    Private Function Drop(ByVal html As String, ParamArray folderAnswers As String()) As Form1
+    ' Drops the HTML (or text) on a new Form1 as Windows Forms does, answers the folder dialog with the
+    ' given buttons (OK chooses the test's folder) and the message box with OK, and waits until the
+    ' form takes drops again.
+    Private Function Drop(ByVal format As String, ByVal html As String, ParamArray folderAnswers As String()) As Form1
         Directory.CreateDirectory(folder)
         Dim server = Serve()
         Dim form As New Form1
@@ -56,7 +65,7 @@ Public Class Form1Tests
         Dim timer As New Windows.Forms.Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub() Answer(form, answers)
         timer.Start()
-        Dim data As New DataObject(DataFormats.Html, String.Format(html, server.Prefixes.First().TrimEnd("/"c)))
+        Dim data As New DataObject(format, String.Format(html, server.Prefixes.First().TrimEnd("/"c)))
         GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, {New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.All)})
         Dim deadline = Date.Now.AddSeconds(30)
         Do While Not form.AllowDrop AndAlso Date.Now < deadline
