@@ -56,7 +56,9 @@ Public Class Form1
         Else
             Me.TopMost = False
             ' On error the partial file is deleted and no further links are downloaded.
-            My.Computer.FileSystem.DeleteFile(FolderBrowserDialog1.SelectedPath + "\" + filename)
+            If My.Computer.FileSystem.FileExists(FolderBrowserDialog1.SelectedPath + "\" + filename) Then
+                My.Computer.FileSystem.DeleteFile(FolderBrowserDialog1.SelectedPath + "\" + filename)
+            End If
             Me.AllowDrop = True
             MsgBox(filename + " 파일에서 오류가 발생하였습니다.")
             Me.TopMost = True
@@ -80,8 +82,11 @@ Public Class Form1
     End Sub
 
     Private Function LinkFileName(ByVal index As Integer) As String
-        ' Files are named from the trimmed link text, e.g. "docs/a.pdf" gives "a.pdf".
-        Return System.IO.Path.GetFileName(Trim(Me.html.Links(index).OuterText))
+        ' Files are named from the trimmed link text, e.g. "docs/a.pdf" gives "a.pdf", or from the
+        ' link's address when the text names no file (an image-only link).
+        Dim name = System.IO.Path.GetFileName(Trim(Me.html.Links(index).OuterText))
+        If name = "" Then name = System.IO.Path.GetFileName(New Uri(Me.html.Links(index).GetAttribute("href")).LocalPath)
+        Return name
     End Function
 
     Function GetHtmlDocument(ByRef strhtml As String) As HtmlDocument

@@ -8,7 +8,8 @@ Public Class Form1Tests
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly served As New Dictionary(Of String, Byte()) From {
         {"/files/a.txt", Text.Encoding.ASCII.GetBytes("first file")},
-        {"/files/b.bin", Enumerable.Range(0, 200000).Select(Function(i) CByte(i Mod 251)).ToArray()}}
+        {"/files/b.bin", Enumerable.Range(0, 200000).Select(Function(i) CByte(i Mod 251)).ToArray()},
+        {"/files/c.png", {1, 2, 3}}}
     Private ReadOnly requested As New List(Of String)
     Private ReadOnly messages As New List(Of String)
     Private folderDialogs As Integer
@@ -23,10 +24,11 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub DroppedLinksAreDownloadedInTurnAfterCancelReopensTheFolderDialog()
-        Dim form = Drop(DataFormats.Html, "<a href=""{0}/files/a.txt"">  docs/a.txt </a> <a href=""{0}/files/b.bin"">b.bin</a>", "Cancel", "OK")
+        Dim form = Drop(DataFormats.Html, "<a href=""{0}/files/a.txt"">  docs/a.txt </a> <a href=""{0}/files/b.bin"">b.bin</a> <a href=""{0}/files/c.png""><img src=""c.png""></a>", "Cancel", "OK")
         Assert.Equal(2, folderDialogs)
         Assert.Equal(served("/files/a.txt"), File.ReadAllBytes(Path.Combine(folder, "a.txt")))
         Assert.Equal(served("/files/b.bin"), File.ReadAllBytes(Path.Combine(folder, "b.bin")))
+        Assert.Equal(served("/files/c.png"), File.ReadAllBytes(Path.Combine(folder, "c.png")))
         Assert.Equal({"다운로드가 완료되었습니다."}, messages)
         Assert.Equal("다운로드 대기 중", form.Label1.Text)
         ' A second drop is refused while the links download, and taken again once they are done.
@@ -51,6 +53,10 @@ Public Class Form1Tests
         Assert.Equal({"/files/a.txt", "/files/missing.pdf"}, requested)
         Assert.Equal({"missing.pdf 파일에서 오류가 발생하였습니다."}, messages)
         Assert.True(form.AllowDrop)
+        ' A link whose text and address name no file can't be saved, and is reported as failing.
+        messages.Clear()
+        Drop(DataFormats.Html, "<a href=""{0}/""><img src=""home.png""></a>", "OK")
+        Assert.Equal({" 파일에서 오류가 발생하였습니다."}, messages)
     End Sub
 
     ' Drops the HTML (or text) on a new Form1 as Windows Forms does, answers the folder dialog with the
