@@ -44,7 +44,6 @@ Public Class Form1
         ' TotalBytesToReceive is -1 when the size is unknown; the current-file bar then stays
         ' unchanged.
         If e.TotalBytesToReceive > 0 Then
-            ProgressBar2.Maximum = 100
             ProgressBar2.Value = e.ProgressPercentage
         End If
     End Sub
